@@ -296,6 +296,7 @@ Public Class frmActualizar
     End Sub
 
     Private Sub FrmActualizar_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+        If IsDisposed Then Exit Sub
         If vlProgramaActivo <> "Desarrollo" Then
             Try
 
@@ -984,6 +985,7 @@ Public Class frmActualizar
     Private Sub FrmActualizar_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         LimpiarDatosAntiguos()
         Cerrar()
+        Application.Exit()
     End Sub
 
     Private Sub Cerrar()
