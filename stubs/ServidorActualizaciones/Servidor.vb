@@ -1,8 +1,6 @@
 ' Sustituto (stub) del servidor de actualizaciones http://www.updates.example/aplicaciones/, que aquí no
 ' existe. Sirve por GET los ficheros de una carpeta según la ruta pedida (404 si falta). El Actualizador
 ' llega a él a través de http_proxy. Uso: mono ServidorActualizaciones.exe <puerto> <carpeta>
-Imports System.IO
-Imports System.Net
 
 Module Servidor
 
