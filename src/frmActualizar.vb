@@ -160,7 +160,6 @@ Public Class frmActualizar
                 vgsVersionLocal = IIf(Environment.GetCommandLineArgs.Length > 2, Environment.GetCommandLineArgs(2), "0.0.0.0").ToString
                 viVersionLocal = CInt(vgsVersionLocal)
             Catch ex As Exception
-                vgsVersionLocal = "0.0.0.0"
                 viVersionLocal = 0
             End Try
         Else
@@ -272,6 +271,7 @@ Public Class frmActualizar
                         vUrlAplicacion &= "DalviRia/"
                         viVersionLocal = 1
                         vgsVersionLocal = GetFileVersion(vEjecutable).ToString
+                        vgbControlVersionNuevo = True
                         vFicheroVersionRemota = vUrlAplicacion & "clienteremoto.version"
 
                     ElseIf File.Exists("DalviRia Garvenia.exe") Then
@@ -343,7 +343,7 @@ Public Class frmActualizar
                 Dim fstrPanel As Stream = cliente.OpenRead(vlFicheroVersionRemota)
                 Dim strLectorPanel As New StreamReader(fstrPanel)
                 vgsVersionRemota = strLectorPanel.ReadToEnd
-                vVersionPanelRemoto = CInt(vgsVersionRemota)
+                vVersionPanelRemoto = CInt(Val(vgsVersionRemota))
                 strLectorPanel.Close()
                 fstrPanel.Close()
             End Using
@@ -354,7 +354,7 @@ Public Class frmActualizar
             If vVersionPanelRemoto > 0 Then
 
                 If File.Exists(vlFicheroVersionLocal) Then
-                    If CInt(vgsVersionLocal) > 0 Then
+                    If Val(vgsVersionLocal) > 0 Then
                         vVersionPanelLocal = viVersionLocal
                         File.Delete(vlFicheroVersionLocal)
                     Else

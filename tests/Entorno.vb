@@ -3,7 +3,7 @@ Public Class Pantalla
     Implements IDisposable
 
     Public Const Nombre As String = ":87"
-    Private ReadOnly vXvfb As Process = Process.Start("Xvfb", Nombre & " -screen 0 1024x768x24")
+    Private ReadOnly vXvfb As Process = Process.Start("Xvfb", Nombre & " -noreset -screen 0 1024x768x24")
 
     Public Sub New()
         Threading.Thread.Sleep(1500)
@@ -64,6 +64,15 @@ Public Class Escenario
 
     Public Function Texto(vlRelativa As String) As String
         Return If(File.Exists(Ruta(vlRelativa)), File.ReadAllText(Ruta(vlRelativa)).TrimStart(ChrW(&HFEFF)), Nothing)
+    End Function
+
+    ' Lo que el programa simulado dejó al arrancar (lo espera 10 s como mucho).
+    Public Function Arranques() As String
+        For vlIntento = 1 To 50
+            If File.Exists(Ruta("app/arranques.txt")) Then Exit For
+            Threading.Thread.Sleep(200)
+        Next
+        Return Texto("app/arranques.txt")
     End Function
 
     ' Valores de registro de Mono: carpeta "home/.mono/registry/CurrentUser/software/priverio" o "registro/LocalMachine/...".
