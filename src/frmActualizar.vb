@@ -14,6 +14,7 @@ Public Class frmActualizar
     Private Const cRutaDesarrolloInformes As String = "D:\Dropbox\Proyectos\Marina Informes\MarinaSoportes\bin\Debug\"
     Private Const cRutaDesarrolloIesWelratro As String = "D:\Dropbox\ProyectosVB\IESip\IESip\bin\Release\"
     Private Const cRutaDesarrolloClienteRemoto As String = "D:\Dropbox\ProyectosVB\RemoteShutdown\bin\"
+    Private Const cRutaDesarrolloMTH As String = "D:\Dropbox\ProyectosVB\MTH\MTH\bin\Release\"
     Private Const cLlaveRegistro As String = "HKEY_CURRENT_USER\Software\PRIVERIO"
     Private Const cRutaAplicaciones As String = "http://www.updates.example/aplicaciones/"
     Private Const csFicheroVersionRemotaActualizador As String = "http://www.updates.example/aplicaciones/actualizador.version"
@@ -662,17 +663,20 @@ Public Class frmActualizar
 
 
             Dim vgiNumeroVersion As Integer = 0
+            Dim vgvVersionRemota As Version
 
             Dim vgsaDatos(2) As String
             Using cliente As New System.Net.WebClient
                 Dim fstrActualizador As Stream = cliente.OpenRead(csFicheroVersionRemotaActualizador)
                 Dim strLectorActualizador As New StreamReader(fstrActualizador)
-                vgiNumeroVersion = strLectorActualizador.ReadToEnd
+                vgvVersionRemota = New Version(strLectorActualizador.ReadToEnd)
+                vgiNumeroVersion = vgvVersionRemota.Revision
                 fstrActualizador.Close()
                 strLectorActualizador.Close()
             End Using
 
             vgiNumeroVersion += 1
+            Dim vgsVersionNueva As String = New Version(vgvVersionRemota.Major, vgvVersionRemota.Minor, vgvVersionRemota.Build, vgiNumeroVersion).ToString
             If IO.File.Exists("D:\Dropbox\ProyectosVB\Actualizador\Actualizador\bin\Release\Actualizador.exe") AndAlso viNumeroEspejosFuncionando > 0 Then
 
                 For i As Integer = 0 To viNumeroEspejosFTP - 1
@@ -683,7 +687,7 @@ Public Class frmActualizar
 
                 Next
                 If chkVersion.Checked = True Then
-                    My.Computer.FileSystem.WriteAllText("D:\Dropbox\ProyectosVB\Actualizador\Actualizador\bin\Release\actualizador.v", vgiNumeroVersion.ToString, False)
+                    My.Computer.FileSystem.WriteAllText("D:\Dropbox\ProyectosVB\Actualizador\Actualizador\bin\Release\actualizador.v", vgsVersionNueva, False)
 
                 End If
 
@@ -714,7 +718,7 @@ Public Class frmActualizar
 
             End If
             If chkVersion.Checked = True Then
-                My.Computer.FileSystem.WriteAllText("actualizador.v", vgiNumeroVersion.ToString, False)
+                My.Computer.FileSystem.WriteAllText("actualizador.v", vgsVersionNueva, False)
                 If viNumeroEspejosFuncionando > 0 Then
                     Dim vbFicheroVersionSubidoWebKeeper As Boolean = False
                     For i As Integer = 0 To viNumeroEspejosFTP - 1
@@ -872,7 +876,17 @@ Public Class frmActualizar
     End Sub
 
     Private Sub LinkMTH_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkMTH.LinkClicked
+        Try
+            LinkMTH.LinkColor = Color.DeepSkyBlue
+            vEjecutable = "MTH.exe"
+            vFicheroVersionLocal = "horse.v"
+            vFicheroVersionRemota = cRutaAplicaciones & "horse.version"
+            SubirAplicacion(vFicheroVersionRemota, vFicheroVersionLocal, cRutaDesarrolloMTH, vEjecutable, "..\..\..\MTH", "", "FTP: Subiendo M.T.H....")
+            LinkMTH.LinkColor = Color.MidnightBlue
 
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error de Subida de M.T.H.", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
     End Sub
 
     Private Sub SubirAplicacion(vlFicheroVersionRemota As String, vlFicheroVersionLocal As String, vlRutaDesarrollo As String, vlEjecutable As String, vlRutaRelativa As String, Optional vlSubCarpetaFTP As String = "", Optional vlsMensaje As String = "Transfiriendo...", Optional vlsVersionEjecutable As String = "0.0.0.0")

@@ -30,9 +30,11 @@ Public Class Escenario
     Public ReadOnly Carpeta As String = Ruta("app")
     Private ReadOnly vPuerto As Integer = PuertoLibre()
     Private ReadOnly vServidor As Process
+    Private ReadOnly vPuertoFtp As Integer = PuertoLibre()
+    Private vFtp As Process
 
     Public Sub New(Optional vlConServidor As Boolean = True)
-        For Each vlSub In {"app", "srv/aplicaciones/DalviRia", "home", "tmp"}
+        For Each vlSub In {"app", "srv/aplicaciones/DalviRia", "home/.local/share", "tmp"}
             Directory.CreateDirectory(Ruta(vlSub))
         Next
         If vlConServidor Then
@@ -102,25 +104,35 @@ Public Class Escenario
         End Using
     End Function
 
+    ' Las ventanas de primer nivel que se ven, con nombre o sin él (también la raíz).
+    Private Shared Function Ventanas() As String()
+        Return Xdotool("search --maxdepth 1 --onlyvisible --name """"").Split(vbLf, StringSplitOptions.RemoveEmptyEntries)
+    End Function
+
+    Private Shared Sub Ordenes(vlOrdenes As String)
+        For Each vlOrden In vlOrdenes.Split("|"c)
+            Threading.Thread.Sleep(200)
+            Xdotool(vlOrden)
+        Next
+    End Sub
+
     ' Arranca el Actualizador en la carpeta app y contesta sus ventanas hasta que termina (60 s como mucho).
     ' Cada paso "Título=órdenes de xdotool" contesta la siguiente ventana de ese título; las demás se cierran con Return.
-    ' Un paso "form:órdenes" se hace sobre el formulario (%w es su ventana) cuando no hay otra ventana abierta.
-    ' Devuelve los títulos de las ventanas que aparecieron, en orden.
+    ' Un paso "@Texto=órdenes" las hace con el ratón sobre el control cuyo texto empieza así cuando no hay otra ventana abierta;
+    ' "?Texto" anota si ese control se ve ("visible" u "oculto"); "@fin" termina el programa. Devuelve los títulos de las ventanas que aparecieron, en orden.
     Public Function Ejecutar(vlArgumentos As String, ParamArray vlPasos() As String) As List(Of String)
         Dim vlTitulos As New List(Of String), vlVistas As New HashSet(Of String), vlPendientes As New Queue(Of String)(vlPasos)
-        Dim vlReloj = Stopwatch.StartNew(), vlUltimo As Double = 0
+        Dim vlReloj = Stopwatch.StartNew(), vlUltimo As Double = 0, vlPrevias = Ventanas()
         Using vlProceso = Iniciar(Compilado("src", "Actualizador.exe"), vlArgumentos, Carpeta)
             Do Until vlProceso.WaitForExit(300)
                 If vlReloj.Elapsed.TotalSeconds > 60 Then
                     vlProceso.Kill(True)
                     Throw New TimeoutException("No terminó por sí solo. Ventanas: " & String.Join(" | ", vlTitulos))
                 End If
-                Dim vlFormulario As String = Nothing, vlDialogo As Boolean = False
-                For Each vlVentana In Xdotool("search --maxdepth 1 --onlyvisible --name .").Split(vbLf, StringSplitOptions.RemoveEmptyEntries)
+                Dim vlDialogo As Boolean = False
+                For Each vlVentana In Ventanas().Except(vlPrevias)
                     Dim vlNombre = Xdotool("getwindowname " & vlVentana).Trim()
-                    If vlNombre = "Actualizador PRIVERIO" Then
-                        vlFormulario = vlVentana
-                    ElseIf vlNombre <> "" Then
+                    If vlNombre <> "Actualizador PRIVERIO" Then
                         vlDialogo = True
                         If vlVistas.Add(vlVentana) Then
                             vlTitulos.Add(vlNombre)
@@ -128,25 +140,56 @@ Public Class Escenario
                             If vlPendientes.Count > 0 AndAlso vlPendientes.Peek().StartsWith(vlNombre & "=") Then vlOrdenes = vlPendientes.Dequeue().Substring(vlNombre.Length + 1)
                             Threading.Thread.Sleep(300)
                             Xdotool("windowfocus --sync " & vlVentana)
-                            For Each vlOrden In vlOrdenes.Split("|"c)
-                                Xdotool(vlOrden)
-                            Next
+                            Ordenes(vlOrdenes)
                             vlUltimo = vlReloj.Elapsed.TotalSeconds
                         End If
                     End If
                 Next
-                If vlFormulario IsNot Nothing AndAlso Not vlDialogo AndAlso vlPendientes.Count > 0 AndAlso vlPendientes.Peek().StartsWith("form:") AndAlso vlReloj.Elapsed.TotalSeconds - vlUltimo > 1.5 Then
-                    For Each vlOrden In vlPendientes.Dequeue().Substring(5).Split("|"c)
-                        Xdotool(vlOrden.Replace("%w", vlFormulario))
-                    Next
-                    vlUltimo = vlReloj.Elapsed.TotalSeconds
+                If Not vlDialogo AndAlso vlPendientes.Count > 0 AndAlso "@?".Contains(vlPendientes.Peek()(0)) AndAlso vlReloj.Elapsed.TotalSeconds - vlUltimo > 1.5 Then
+                    Dim vlPaso = vlPendientes.Peek(), vlIgual = vlPaso.LastIndexOf("="c)
+                    Dim vlControl = Xdotool("search --onlyvisible --name ""^" & Regex.Escape(If(vlIgual > 0, vlPaso.Substring(1, vlIgual - 1), vlPaso.Substring(1))) & """").Split(vbLf)(0)
+                    If vlPaso = "@fin" Then
+                        vlPendientes.Dequeue()
+                        vlProceso.Kill()
+                    ElseIf vlPaso.StartsWith("?") Then
+                        vlTitulos.Add(If(vlControl <> "", "visible", "oculto"))
+                        vlPendientes.Dequeue()
+                    ElseIf vlControl <> "" Then
+                        vlPendientes.Dequeue()
+                        Xdotool("mousemove --window " & vlControl & " 10 7")
+                        Ordenes(vlPaso.Substring(vlIgual + 1))
+                        vlUltimo = vlReloj.Elapsed.TotalSeconds
+                    End If
                 End If
             Loop
         End Using
+        Assert.Empty(vlPendientes)
         Return vlTitulos
     End Function
 
+    ' Modo mantenimiento: Upload = 1 y, con vlEspejos, tres espejos FTP (pyftpdlib) en ftp/m0..m2 con usuario "usuario" y
+    ' clave "clave"; el registro da al tercero vlClave2. Informes sube su versión a DalviRia/share/Dalviria: bajo Mono
+    ' el nombre de su fichero local es "share\Dalviria\informes.v" y la URI cambia las "\" por "/".
+    Public Sub Mantenimiento(vlEspejos As Boolean, Optional vlClave2 As String = "clave")
+        Dim vlAjustes As New List(Of String) From {"Upload=1"}
+        For vlEspejo = 0 To 2
+            Directory.CreateDirectory(Ruta($"ftp/m{vlEspejo}/DalviRia/share/Dalviria"))
+            If vlEspejos Then vlAjustes.AddRange({$"FTPs{vlEspejo}={Ftp}m{vlEspejo}/", $"FTPu{vlEspejo}=usuario", $"FTPp{vlEspejo}=" & If(vlEspejo = 2, vlClave2, "clave")})
+        Next
+        Registro("home/.mono/registry/CurrentUser/software/priverio", vlAjustes.ToArray())
+        vFtp = Process.Start(New ProcessStartInfo("/usr/bin/python3", $"-m pyftpdlib -i 127.0.0.1 -p {vPuertoFtp} -w -d {Ruta("ftp")} -u usuario -P clave") With {.RedirectStandardError = True})
+        vFtp.BeginErrorReadLine()
+        Threading.Thread.Sleep(1500)
+    End Sub
+
+    Public ReadOnly Property Ftp As String
+        Get
+            Return $"ftp://127.0.0.1:{vPuertoFtp}/"
+        End Get
+    End Property
+
     Public Sub Dispose() Implements IDisposable.Dispose
+        If vFtp IsNot Nothing Then vFtp.Kill()
         If vServidor IsNot Nothing Then vServidor.Kill()
     End Sub
 End Class
