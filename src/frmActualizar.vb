@@ -65,20 +65,21 @@ Public Class frmActualizar
     Private Sub UploadFile(ByVal _FileName As String, ByVal _UploadPath As String, ByVal _FTPUser As String, ByVal _FTPPass As String)
 
         Dim _FileInfo As New System.IO.FileInfo(_FileName)
-        Dim _FtpWebRequest As System.Net.FtpWebRequest = CType(System.Net.FtpWebRequest.Create(New System.Uri(_UploadPath)), System.Net.FtpWebRequest)
-
-        _FtpWebRequest.Credentials = New System.Net.NetworkCredential(_FTPUser, _FTPPass)
-        _FtpWebRequest.KeepAlive = False
-        _FtpWebRequest.Timeout = 20000
-        _FtpWebRequest.Method = System.Net.WebRequestMethods.Ftp.UploadFile
-        _FtpWebRequest.UseBinary = True
-        _FtpWebRequest.ContentLength = _FileInfo.Length
-
-        Dim intBufferLength As Integer = 2048
-        Dim arrbytBuffer(intBufferLength - 1) As Byte
-        Dim _FileStream As System.IO.FileStream = _FileInfo.OpenRead()
+        Dim _FileStream As System.IO.FileStream = Nothing
 
         Try
+            Dim _FtpWebRequest As System.Net.FtpWebRequest = CType(System.Net.FtpWebRequest.Create(New System.Uri(_UploadPath)), System.Net.FtpWebRequest)
+
+            _FtpWebRequest.Credentials = New System.Net.NetworkCredential(_FTPUser, _FTPPass)
+            _FtpWebRequest.KeepAlive = False
+            _FtpWebRequest.Timeout = 20000
+            _FtpWebRequest.Method = System.Net.WebRequestMethods.Ftp.UploadFile
+            _FtpWebRequest.UseBinary = True
+            _FtpWebRequest.ContentLength = _FileInfo.Length
+
+            Dim intBufferLength As Integer = 2048
+            Dim arrbytBuffer(intBufferLength - 1) As Byte
+            _FileStream = _FileInfo.OpenRead()
 
             Dim _Stream As System.IO.Stream = _FtpWebRequest.GetRequestStream()
 
@@ -96,6 +97,7 @@ Public Class frmActualizar
             _FileStream.Dispose()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error de 'Upload Sub'", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            If _FileStream IsNot Nothing Then _FileStream.Close()
 
         End Try
     End Sub
@@ -459,6 +461,7 @@ Public Class frmActualizar
             Rename("PRIVERIO_DalviRia.tool.descarga.bak", vlEjecutable)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error cambiando nombre .bak (en Actualización a versión Beta)", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Recupera_Backup(vlEjecutable)
             Close()
         End Try
 
@@ -802,7 +805,7 @@ Public Class frmActualizar
 
     Private Sub LinkRemoto_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkRemoto.LinkClicked
         Try
-            LinkBuscador.LinkColor = Color.DeepSkyBlue
+            LinkRemoto.LinkColor = Color.DeepSkyBlue
             vEjecutable = "DalviriaRemoteClientX.exe"
             If IO.File.Exists(cRutaDesarrolloClienteRemoto & vEjecutable) Then
                 vgsVersionLocal = GetFileVersion(cRutaDesarrolloClienteRemoto & vEjecutable).ToString
@@ -816,7 +819,7 @@ Public Class frmActualizar
             vFicheroVersionLocal = "clienteremoto.v"
             vFicheroVersionRemota = vUrlAplicacion & "clienteremoto.version"
             SubirAplicacion(vFicheroVersionRemota, vFicheroVersionLocal, cRutaDesarrolloClienteRemoto, vEjecutable, "..\..\..\RemoteShutdown", "DalviRia/", "FTP: Subiendo Buscador IPs...", vgsVersionLocal)
-            LinkBuscador.LinkColor = Color.MidnightBlue
+            LinkRemoto.LinkColor = Color.MidnightBlue
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error subiendo Cliente de Apagado Remoto (IES Welratro)", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -863,7 +866,7 @@ Public Class frmActualizar
             If MessageBox.Show("La variable con el número de versión debe estar actualizada en el código del proyecto (es recomendable haber ejecutado también una vez el programa desde Visual Studio antes de subirlo para que actualice el fichero de versión local, por si falla el acceso a la versión remota)." & vbLf & "Pulsa 'Cancelar' en caso de que todavía no se haya cambiado.", "¿Está actualizada la versión en el proyecto?", MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.OK Then
                 LinkInformes.LinkColor = Color.DeepSkyBlue
                 vEjecutable = "DalviRia Marina.exe"
-                vUrlAplicacion &= "DalviRia/"
+                vUrlAplicacion = "http://www.updates.example/aplicaciones/DalviRia/"
                 vFicheroVersionLocal = vgsLocalAppData & "\informes.v"
                 vFicheroVersionRemota = vUrlAplicacion & "informes.version"
                 SubirAplicacion(vFicheroVersionRemota, vFicheroVersionLocal, cRutaDesarrolloInformes, vEjecutable, "..\..\..\Marina Informes", "DalviRia/", "FTP: Subiendo Cambiador Informes...")
@@ -919,7 +922,7 @@ Public Class frmActualizar
             End If
 
             If chkVersion.Checked = True Then
-                vlFicheroVersionLocal = IIf(Directory.Exists(vlRutaDesarrollo), vlRutaDesarrollo & vlFicheroVersionLocal, vlFicheroVersionLocal).ToString
+                vlFicheroVersionLocal = IIf(Directory.Exists(vlRutaDesarrollo), Path.Combine(vlRutaDesarrollo, vlFicheroVersionLocal), vlFicheroVersionLocal).ToString
                 If vlsVersionEjecutable = "0.0.0.0" Then
                     vVersionPanelRemoto = CInt(IIf(vVersionPanelRemoto > 0, vVersionPanelRemoto + 1, IIf(vVersionPanelLocal > 0, vVersionPanelLocal + 1, 1)))
                     My.Computer.FileSystem.WriteAllText(vlFicheroVersionLocal, vVersionPanelRemoto.ToString, False)

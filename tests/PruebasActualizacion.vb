@@ -56,12 +56,16 @@ Public Class PruebasActualizacion
         End Using
     End Sub
 
+    ' Con panel.v = 77 la beta: si falta beta/PanelDM.exe el Panel vuelve de la copia.
     <Theory>
-    <InlineData("PRIVERIO Panel.exe", "Error en descarga (Cód.5)")>
-    <InlineData("panel.version", "Error Comprabando Versión Remota|Fallo en servidor de internet")>
-    Public Sub SinFicheroEnElServidorAvisaYDejaElProgramaEnSuSitio(vlFalta As String, vlAvisos As String)
+    <InlineData("PRIVERIO Panel.exe", "0", "Error en descarga (Cód.5)")>
+    <InlineData("panel.version", "0", "Error Comprabando Versión Remota|Fallo en servidor de internet")>
+    <InlineData("beta/PanelDM.exe", "77", "Error en descarga (Cód.5)")>
+    Public Sub SinFicheroEnElServidorAvisaYDejaElProgramaEnSuSitio(vlFalta As String, vlVersionLocal As String, vlAvisos As String)
         Using vlEscenario = Servido("PRIVERIO Panel.exe", "PRIVERIO Panel.exe")
             vlEscenario.Fichero("srv/aplicaciones/panel.version", "9")
+            vlEscenario.Fichero("app/panel.v", vlVersionLocal)
+            vlEscenario.Fichero("srv/aplicaciones/beta/PanelDM.exe")
             File.Delete(vlEscenario.Ruta("srv/aplicaciones/" & vlFalta))
             Assert.Equal(vlAvisos.Split("|"c), vlEscenario.Ejecutar("Panel"))
             Assert.Equal("viejo", vlEscenario.Texto("app/PRIVERIO Panel.exe"))

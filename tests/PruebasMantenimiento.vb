@@ -65,6 +65,32 @@ Public Class PruebasMantenimiento
         End Using
     End Sub
 
+    ' Solo el primer espejo está en el registro: los otros dos fallan en UploadFile y el primero recibe el programa y su versión.
+    <Fact>
+    Public Sub UnEspejoSinConfigurarNoImpideSubirALosDemas()
+        Using vlEscenario = EnMantenimiento()
+            vlEscenario.Registro("home/.mono/registry/CurrentUser/software/priverio", "Upload=1", $"FTPs0={vlEscenario.Ftp}m0/", "FTPu0=usuario", "FTPp0=clave")
+            vlEscenario.Fichero("app/D:\Dropbox\ProyectosVB\DPanel\DPanel\bin\Release\PRIVERIO Panel.exe")
+            vlEscenario.Ejecutar("", "@Subir PRIVERIO &Panel=click 1", cSalir)
+            Assert.True(File.Exists(vlEscenario.Ruta("ftp/m0/PRIVERIO Panel.exe")))
+            Assert.Equal("5", vlEscenario.Texto("ftp/m0/panel.version"))
+        End Using
+    End Sub
+
+    ' Con la carpeta de desarrollo de Informes, su versión sigue en su ruta absoluta; la segunda subida lee la misma versión remota.
+    <Fact>
+    Public Sub SubirInformesDosVecesConSuCarpetaDeDesarrolloPublicaLaMismaVersion()
+        Using vlEscenario = EnMantenimiento()
+            vlEscenario.Fichero("srv/aplicaciones/DalviRia/informes.version", "4")
+            vlEscenario.Fichero("app/DalviRia Marina.exe")
+            Directory.CreateDirectory(vlEscenario.Ruta("app/D:\Dropbox\Proyectos\Marina Informes\MarinaSoportes\bin\Debug\"))
+            Dim vlSubida = {"@Subir &Marina Soportes=click 1", cUsuario, cClave, cUsuario, cClave, cUsuario, cClave}
+            Dim vlAvisos = vlEscenario.Ejecutar("", vlSubida.Concat(vlSubida).Append(cSalir).ToArray())
+            Assert.Equal(2, vlAvisos.Where(Function(t) t = "Subida Actualización a Versión: 5").Count())
+            Assert.Equal("5", vlEscenario.Texto("ftp/m0/DalviRia/share/Dalviria/informes.version"))
+        End Using
+    End Sub
+
     ' Upload = 1 sin espejos y el Panel al día: ofrece "=> Actualizar <=" con los enlaces de subida.
     Private Shared Function PanelAlDia() As Escenario
         Dim vlEscenario = EnMantenimiento(False)
