@@ -55,7 +55,7 @@ Public Class frmActualizar
 
     End Sub
 
-    Private Sub Form1_MouseMove(sender As Object, e As MouseEventArgs) Handles Me.MouseMove, txtVersion.MouseMove, chkVersion.MouseMove
+    Private Sub FrmActualizar_MouseMove(sender As Object, e As MouseEventArgs) Handles Me.MouseMove, txtVersion.MouseMove, chkVersion.MouseMove
         If e.Button = MouseButtons.Left Then
             MoverForm()
 
