@@ -129,8 +129,7 @@ Public Class frmActualizar
             End Using
             If Len(vgsVersionRemotaActualizador) > 6 Then
                 Dim vgvVersionRemotaActualizador As Version = New Version(vgsVersionRemotaActualizador)
-                Dim vgvVersionActualizador As Version = cgvVersionActualizador
-                If vgvVersionRemotaActualizador > vgvVersionActualizador Then
+                If vgvVersionRemotaActualizador > cgvVersionActualizador Then
                     MessageBox.Show("La teórica versión remota del actualizador es superior a la actual.", "Actualizador desactualizado", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Close()
                 Else
