@@ -181,13 +181,13 @@ Public Class frmActualizar
                 Case "IPBuscador"
                     vEjecutable = "Dalviria IES.exe"
                     vUrlAplicacion &= "DalviRia/"
-                    vFicheroVersionLocal = "D:\Dropbox\ProyectosVB\IESip\IESip\bin\Release\ipbuscador.v"
+                    vFicheroVersionLocal = cRutaDesarrolloIesWelratro & "ipbuscador.v"
                     vFicheroVersionRemota = vUrlAplicacion & "ipbuscador.version"
 
                 Case "ClienteRemoto"
                     vEjecutable = "DalviriaRemoteClientX.exe"
                     vUrlAplicacion &= "DalviRia/"
-                    vFicheroVersionLocal = "D:\Dropbox\ProyectosVB\RemoteShutdown\bin\clienteremoto.v"
+                    vFicheroVersionLocal = cRutaDesarrolloClienteRemoto & "clienteremoto.v"
                     vFicheroVersionRemota = vUrlAplicacion & "clienteremoto.version"
                     vgbControlVersionNuevo = True
 
@@ -240,7 +240,7 @@ Public Class frmActualizar
                     End If
                     vUrlAplicacion &= "DalviRia/"
                     vEjecutable = "DalviRia_msn.exe"
-                    vFicheroVersionLocal = "C:\DalviRia\historialesmsn.v"
+                    vFicheroVersionLocal = cgsCarpetaCDalviRia & "\historialesmsn.v"
                     vFicheroVersionRemota = vUrlAplicacion & "historialesmsn.version"
 
                 Case "LoL_Extras"
@@ -679,17 +679,17 @@ Public Class frmActualizar
 
             vgiNumeroVersion += 1
             Dim vgsVersionNueva As String = New Version(vgvVersionRemota.Major, vgvVersionRemota.Minor, vgvVersionRemota.Build, vgiNumeroVersion).ToString
-            If IO.File.Exists("D:\Dropbox\ProyectosVB\Actualizador\Actualizador\bin\Release\Actualizador.exe") AndAlso viNumeroEspejosFuncionando > 0 Then
+            If IO.File.Exists(cRutaDesarrolloActualizador & cEjecutableActualizador) AndAlso viNumeroEspejosFuncionando > 0 Then
 
                 For i As Integer = 0 To viNumeroEspejosFTP - 1
                     If csaFTP(3, i) = "S" Then
-                        UploadFile("D:\Dropbox\ProyectosVB\Actualizador\Actualizador\bin\Release\Actualizador.exe", csaFTP(0, i) & cEjecutableActualizador, csaFTP(1, i), csaFTP(2, i))
+                        UploadFile(cRutaDesarrolloActualizador & cEjecutableActualizador, csaFTP(0, i) & cEjecutableActualizador, csaFTP(1, i), csaFTP(2, i))
 
                     End If
 
                 Next
                 If chkVersion.Checked = True Then
-                    My.Computer.FileSystem.WriteAllText("D:\Dropbox\ProyectosVB\Actualizador\Actualizador\bin\Release\actualizador.v", vgsVersionNueva, False)
+                    My.Computer.FileSystem.WriteAllText(cRutaDesarrolloActualizador & "actualizador.v", vgsVersionNueva, False)
 
                 End If
 
@@ -776,7 +776,7 @@ Public Class frmActualizar
         Try
             LinkCopiador.LinkColor = Color.DeepSkyBlue
             vEjecutable = "DalviRia Garvenia.exe"
-            vUrlAplicacion = "http://www.updates.example/aplicaciones/DalviRia/"
+            vUrlAplicacion = cRutaAplicaciones & "DalviRia/"
             vFicheroVersionLocal = "copiador.v"
             vFicheroVersionRemota = vUrlAplicacion & "copiador.version"
             SubirAplicacion(vFicheroVersionRemota, vFicheroVersionLocal, cRutaDesarrolloCopiador, vEjecutable, "..\..\..\Norravex As Garvenia", "DalviRia/", "FTP: Subiendo Copiador Gasolinera...")
@@ -791,7 +791,7 @@ Public Class frmActualizar
         Try
             LinkBuscador.LinkColor = Color.DeepSkyBlue
             vEjecutable = "Dalviria IES.exe"
-            vUrlAplicacion = "http://www.updates.example/aplicaciones/DalviRia/"
+            vUrlAplicacion = cRutaAplicaciones & "DalviRia/"
             vFicheroVersionLocal = "ipbuscador.v"
             vFicheroVersionRemota = vUrlAplicacion & "ipbuscador.version"
             SubirAplicacion(vFicheroVersionRemota, vFicheroVersionLocal, cRutaDesarrolloIesWelratro, vEjecutable, "..\..\..\IESip", "DalviRia/", "FTP: Subiendo Buscador IPs...")
@@ -814,7 +814,7 @@ Public Class frmActualizar
                 vgsVersionLocal = "0.0.0.0"
             End If
 
-            vUrlAplicacion = "http://www.updates.example/aplicaciones/DalviRia/"
+            vUrlAplicacion = cRutaAplicaciones & "DalviRia/"
             vFicheroVersionLocal = "clienteremoto.v"
             vFicheroVersionRemota = vUrlAplicacion & "clienteremoto.version"
             SubirAplicacion(vFicheroVersionRemota, vFicheroVersionLocal, cRutaDesarrolloClienteRemoto, vEjecutable, "..\..\..\RemoteShutdown", "DalviRia/", "FTP: Subiendo Buscador IPs...", vgsVersionLocal)
@@ -831,7 +831,7 @@ Public Class frmActualizar
         Try
             LinkGas.LinkColor = Color.DeepSkyBlue
             vEjecutable = "CertificadosGas.exe"
-            vUrlAplicacion = "http://www.updates.example/aplicaciones/DalviRia/"
+            vUrlAplicacion = cRutaAplicaciones & "DalviRia/"
             vFicheroVersionLocal = "gaslistados.v"
             vFicheroVersionRemota = vUrlAplicacion & "gaslistados.version"
             SubirAplicacion(vFicheroVersionRemota, vFicheroVersionLocal, cRutaDesarrolloGas, vEjecutable, "..\..\..\TelnezaListados", "DalviRia/", "FTP: Subiendo Gas Natural...")
@@ -848,7 +848,7 @@ Public Class frmActualizar
         Try
             LinkBrivedor.LinkColor = Color.DeepSkyBlue
             vEjecutable = "Dalviria Copias Brivedor.exe"
-            vUrlAplicacion = "http://www.updates.example/aplicaciones/DalviRia/"
+            vUrlAplicacion = cRutaAplicaciones & "DalviRia/"
             vFicheroVersionLocal = "copiabrivedor.v"
             vFicheroVersionRemota = vUrlAplicacion & "copiabrivedor.version"
             SubirAplicacion(vFicheroVersionRemota, vFicheroVersionLocal, cRutaDesarrolloBrivedor, vEjecutable, "..\..\..\Copiador Brivedor", "DalviRia/", "FTP: Subiendo Copiador Brivedor...")
@@ -865,7 +865,7 @@ Public Class frmActualizar
             If MessageBox.Show("La variable con el número de versión debe estar actualizada en el código del proyecto (es recomendable haber ejecutado también una vez el programa desde Visual Studio antes de subirlo para que actualice el fichero de versión local, por si falla el acceso a la versión remota)." & vbLf & "Pulsa 'Cancelar' en caso de que todavía no se haya cambiado.", "¿Está actualizada la versión en el proyecto?", MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.OK Then
                 LinkInformes.LinkColor = Color.DeepSkyBlue
                 vEjecutable = "DalviRia Marina.exe"
-                vUrlAplicacion = "http://www.updates.example/aplicaciones/DalviRia/"
+                vUrlAplicacion = cRutaAplicaciones & "DalviRia/"
                 vFicheroVersionLocal = vgsLocalAppData & "\informes.v"
                 vFicheroVersionRemota = vUrlAplicacion & "informes.version"
                 SubirAplicacion(vFicheroVersionRemota, vFicheroVersionLocal, cRutaDesarrolloInformes, vEjecutable, "..\..\..\Marina Informes", "DalviRia/", "FTP: Subiendo Cambiador Informes...")
